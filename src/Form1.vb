@@ -70,6 +70,7 @@ Public Class Form1
 
         web_readDenpyo(stdTarget)
         web_readShime(stdTarget, stShime)
+        txtZenkuri.Text = stShime.zenkuri.ToString("#,##0")
 
         resetKei()
         ResetListViewTekiyo()
