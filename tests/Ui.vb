@@ -10,6 +10,7 @@ Module Ui
     Public Texts As New List(Of String)
     Public Answers As New Queue(Of DialogResult)
     Public Dialogs As New Queue(Of Action(Of Form))
+    Private dialogError As Exception
     Public Const Conn As String = "Server=localhost;Database=evdavo_test;User ID=evdavo;Password=evdavo"
 
     Public Function Dir() As String
@@ -20,7 +21,7 @@ Module Ui
         Dim err As Exception = Nothing
         Texts.Clear()
         Answers.Clear()
-        Dialogs.Clear()
+        dialogError = Nothing
         Dim t As New Threading.Thread(
             Sub()
                 Dim boxes As New Timer With {.Interval = 30}
@@ -34,6 +35,7 @@ Module Ui
                 Catch ex As Exception
                     err = ex
                 End Try
+                err = If(dialogError, err)
                 boxes.Dispose()
                 dlgs.Dispose()
                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
@@ -43,6 +45,7 @@ Module Ui
         t.SetApartmentState(Threading.ApartmentState.STA)
         t.Start()
         t.Join()
+        Dialogs.Clear()
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 
@@ -63,7 +66,12 @@ Module Ui
         If f Is Nothing OrElse Not f.Modal OrElse f.GetType().Name = "MessageBoxForm" OrElse Dialogs.Count = 0 Then Exit Sub
         Dim t As Timer = sender
         t.Stop()
-        Dialogs.Dequeue()(f)
+        Try
+            Dialogs.Dequeue()(f)
+        Catch ex As Exception
+            dialogError = ex
+            f.Close()
+        End Try
         t.Start()
     End Sub
 
