@@ -161,4 +161,10 @@ Public Class Form1Tests
                 Assert.Equal("食費 850", Rows(f.lvOut))
             End Sub)
     End Sub
+    <Fact>
+    Public Sub HelpFileLiesBesideTheProgram()
+        Dim chm As Byte() = IO.File.ReadAllBytes(IO.Path.Combine(Dir(), "evdavo.chm"))
+        Assert.Equal("ITSF", Text.Encoding.ASCII.GetString(chm, 0, 4))
+        Assert.Contains("/evdavo.html", Text.Encoding.ASCII.GetString(chm))
+    End Sub
 End Class
