@@ -201,13 +201,21 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 値は @p0, @p1 ... として渡す。戻り値は AUTO_INCREMENT で振られた id。
+    ''' 値は @p0, @p1 ... として渡す。
+    ''' </summary>
+    Private Function dbCommand(ByVal cn As MySqlConnection, ByVal sql As String, ByVal prm() As Object) As MySqlCommand
+        Dim cmd As New MySqlCommand(sql, cn)
+        For i As Integer = 0 To prm.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, prm(i))
+        Next
+        Return cmd
+    End Function
+
+    ''' <summary>
+    ''' 戻り値は AUTO_INCREMENT で振られた id。
     ''' </summary>
     Private Function dbExec(ByVal sql As String, ByVal ParamArray prm() As Object) As Integer
-        Using cn As MySqlConnection = dbOpen(), cmd As New MySqlCommand(sql, cn)
-            For i As Integer = 0 To prm.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, prm(i))
-            Next
+        Using cn As MySqlConnection = dbOpen(), cmd As MySqlCommand = dbCommand(cn, sql, prm)
             cmd.ExecuteNonQuery()
             Return CInt(cmd.LastInsertedId)
         End Using
@@ -215,10 +223,7 @@ Module data
 
     Private Function dbQuery(ByVal sql As String, ByVal ParamArray prm() As Object) As DataRowCollection
         Dim tbl As New DataTable
-        Using cn As MySqlConnection = dbOpen(), cmd As New MySqlCommand(sql, cn)
-            For i As Integer = 0 To prm.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, prm(i))
-            Next
+        Using cn As MySqlConnection = dbOpen(), cmd As MySqlCommand = dbCommand(cn, sql, prm)
             tbl.Load(cmd.ExecuteReader())
         End Using
         Return tbl.Rows

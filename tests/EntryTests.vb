@@ -4,10 +4,6 @@
 Public Class EntryTests
     Const Kamoku As String = "INSERT INTO kamoku VALUES (10, '食費', 1, 0), (20, '給与', 0, 0);"
 
-    Private Shared Function D(ByVal back As Integer, ByVal day As Integer) As String
-        Return New Date(Now.Year, Now.Month, day).AddMonths(-back).ToString("yyyy-MM-dd")
-    End Function
-
     Private Shared Sub Keys(ByVal f As Form1, ByVal ParamArray buttons() As Button)
         For Each b As Button In buttons
             Click(b)

@@ -4,13 +4,6 @@
 Public Class Form1Tests
     Const Kamoku As String = "INSERT INTO kamoku VALUES (10, '食費', 1, 0), (20, '給与', 0, 0), (30, '雑費', 1, 1);"
 
-    ''' <summary>
-    ''' The date of day d in the month that lies back months before this one, as SQL text.
-    ''' </summary>
-    Private Shared Function D(ByVal back As Integer, ByVal day As Integer) As String
-        Return New Date(Now.Year, Now.Month, day).AddMonths(-back).ToString("yyyy-MM-dd")
-    End Function
-
     Private Shared Function Rows(ByVal lv As ListView) As String
         Return String.Join("/", lv.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))))
     End Function

@@ -112,4 +112,11 @@ Module Ui
         b.PerformClick()
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' The date of day d in the month that lies back months before this one, as SQL text.
+    ''' </summary>
+    Public Function D(ByVal back As Integer, ByVal day As Integer) As String
+        Return New Date(Now.Year, Now.Month, day).AddMonths(-back).ToString("yyyy-MM-dd")
+    End Function
 End Module
