@@ -150,8 +150,15 @@ Module data
         dbPassword = iniRead("DB", "password", "evdavo")
     End Sub
 
+    ''' <summary>
+    ''' [TAB] のキーは一覧ごとの接頭辞と列番号: Out0, In1, Den2 など。
+    ''' </summary>
+    Private Function tabColumns(ByVal colOut() As Integer, ByVal colIn() As Integer, ByVal colDen() As Integer) As Dictionary(Of String, Integer())
+        Return New Dictionary(Of String, Integer()) From {{"Out", colOut}, {"In", colIn}, {"Den", colDen}}
+    End Function
+
     Public Sub dt_readINITab(ByVal colOut() As Integer, ByVal colIn() As Integer, ByVal colDen() As Integer)
-        For Each w As KeyValuePair(Of String, Integer()) In New Dictionary(Of String, Integer()) From {{"Out", colOut}, {"In", colIn}, {"Den", colDen}}
+        For Each w As KeyValuePair(Of String, Integer()) In tabColumns(colOut, colIn, colDen)
             For i As Integer = 0 To w.Value.Length - 1
                 w.Value(i) = cmn_CInt(iniRead("TAB", w.Key & i, w.Value(i).ToString))
             Next
@@ -159,7 +166,7 @@ Module data
     End Sub
 
     Public Sub dt_writeINITabWidth(ByVal colOut() As Integer, ByVal colIn() As Integer, ByVal colDen() As Integer)
-        For Each w As KeyValuePair(Of String, Integer()) In New Dictionary(Of String, Integer()) From {{"Out", colOut}, {"In", colIn}, {"Den", colDen}}
+        For Each w As KeyValuePair(Of String, Integer()) In tabColumns(colOut, colIn, colDen)
             For i As Integer = 0 To w.Value.Length - 1
                 iniWrite("TAB", w.Key & i, w.Value(i).ToString)
             Next
