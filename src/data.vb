@@ -1,8 +1,9 @@
 Imports MySqlConnector
 
 ''' <summary>
-''' 家計簿のデータ層。web_ は MariaDB を読み書きし、dt_ はメモリ上の配列を扱う。
-''' 配列は書き込みの後に読み直し、データベースが今持つとおりにしておく。
+''' The account book's data layer. The web_ functions read and write MariaDB, and the dt_
+''' functions work on the arrays in memory. The arrays are read again after each write, so they
+''' hold what the database holds now.
 ''' </summary>
 Module data
     <Serializable()> Public Structure ST_PERSON
@@ -24,7 +25,7 @@ Module data
     End Structure
 
     ''' <summary>
-    ''' type 0 は入金、1 は出金。
+    ''' type 0 is income, 1 is expense.
     ''' </summary>
     <Serializable()> Public Structure ST_KAMOKU
         Dim id As Integer
@@ -120,7 +121,8 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 同じキーの行を置き換え、無ければ節の末尾に足す。節も無ければファイルの末尾に作る。
+    ''' Replaces the line with the same key, or adds it at the end of its section. A missing section
+    ''' is created at the end of the file.
     ''' </summary>
     Public Sub iniWrite(ByVal section As String, ByVal key As String, ByVal value As String)
         Dim lines As New List(Of String)
@@ -151,7 +153,7 @@ Module data
     End Sub
 
     ''' <summary>
-    ''' [TAB] のキーは一覧ごとの接頭辞と列番号: Out0, In1, Den2 など。
+    ''' A [TAB] key is the list's prefix and the column number: Out0, In1, Den2 and so on.
     ''' </summary>
     Private Function tabColumns(ByVal colOut() As Integer, ByVal colIn() As Integer, ByVal colDen() As Integer) As Dictionary(Of String, Integer())
         Return New Dictionary(Of String, Integer()) From {{"Out", colOut}, {"In", colIn}, {"Den", colDen}}
@@ -176,7 +178,8 @@ Module data
     '---------------------------------------------------------------- 認証
 
     ''' <summary>
-    ''' 1 は認証キーファイルが無い、2 は認証キーファイルを検証できない。0 を返すことはない。
+    ''' Returns 1 when there is no key file and 2 when the key file can't be verified. 0 is never
+    ''' returned.
     ''' </summary>
     Public Function dc_getActivateKey() As Integer
         If Not IO.File.Exists(IO.Path.Combine(My.Application.Info.DirectoryPath, "evdavo.key")) Then
@@ -208,7 +211,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 値は @p0, @p1 ... として渡す。
+    ''' Values are passed as @p0, @p1 and so on.
     ''' </summary>
     Private Function dbCommand(ByVal cn As MySqlConnection, ByVal sql As String, ByVal prm() As Object) As MySqlCommand
         Dim cmd As New MySqlCommand(sql, cn)
@@ -219,7 +222,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 戻り値は AUTO_INCREMENT で振られた id。
+    ''' Returns the id that AUTO_INCREMENT gave the new row.
     ''' </summary>
     Private Function dbExec(ByVal sql As String, ByVal ParamArray prm() As Object) As Integer
         Using cn As MySqlConnection = dbOpen(), cmd As MySqlCommand = dbCommand(cn, sql, prm)
@@ -253,7 +256,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 削除されていない人を読む。接続できなければ -1。
+    ''' Reads the people who are not deleted. Returns -1 when the database can't be reached.
     ''' </summary>
     Public Function web_readPerson() As Integer
         Dim rows As DataRowCollection
@@ -274,7 +277,8 @@ Module data
     End Function
 
     ''' <summary>
-    ''' stKamoku には削除済みも含めた全科目、stKamokuOut と stKamokuIn には生きている出金と入金の科目。
+    ''' stKamoku receives every category, deleted ones included. stKamokuOut and stKamokuIn receive
+    ''' the expense and income categories that are not deleted.
     ''' </summary>
     Public Sub web_readKamoku()
         Dim rows As DataRowCollection = dbQuery("SELECT id, name, type, deleteflag FROM kamoku ORDER BY id")
@@ -313,7 +317,8 @@ Module data
     End Sub
 
     ''' <summary>
-    ''' 終了時に呼ばれる。他の人が足した選択肢は消さず、既にあるものはそのまま残す。
+    ''' Called on closing. Choices that other people added are not removed, and those already
+    ''' stored are left as they are.
     ''' </summary>
     Public Sub web_writeTekiyoSub()
         Try
@@ -325,7 +330,7 @@ Module data
     End Sub
 
     ''' <summary>
-    ''' 選択中の人の、std の月の伝票を日付順に stDenpyo へ読む。
+    ''' Reads the selected person's entries for the month of std into stDenpyo, in date order.
     ''' </summary>
     Public Sub web_readDenpyo(ByVal std As ST_DATE)
         Dim sdt0 As ST_DATE = std
@@ -348,7 +353,8 @@ Module data
     End Sub
 
     ''' <summary>
-    ''' その月の締めがあれば s に読んで -1、無ければ s を空にして 0。
+    ''' Reads the month's closing record into s and returns -1 when one exists. Otherwise s is
+    ''' cleared and 0 is returned.
     ''' </summary>
     Public Function web_readShime(ByVal std As ST_DATE, ByRef s As ST_SHIME) As Integer
         std.day = 1
@@ -394,7 +400,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 全員の伝票の科目CDを書き換える。
+    ''' Rewrites the category code in everyone's entries.
     ''' </summary>
     Public Sub dt_changeDenpyoKamoku(ByVal oldId As Integer, ByVal newId As Integer)
         dbExec("UPDATE denpyo SET kamoku = @p1 WHERE kamoku = @p0", oldId, newId)
@@ -402,7 +408,7 @@ Module data
     End Sub
 
     ''' <summary>
-    ''' oldId が 0 なら追加、それ以外は oldId の科目を st で置き換える。
+    ''' Adds st when oldId is 0. Otherwise st replaces the category whose code is oldId.
     ''' </summary>
     Public Sub dt_writeKamoku(ByVal st As ST_KAMOKU, ByVal oldId As Integer)
         If oldId = 0 Then
@@ -416,7 +422,7 @@ Module data
     End Sub
 
     ''' <summary>
-    ''' id が 0 なら追加、それ以外は名前と削除フラグを書く。
+    ''' Adds st when its id is 0. Otherwise only the name and the delete flag are written.
     ''' </summary>
     Public Sub dt_writePerson(ByVal st As ST_PERSON)
         If st.id = 0 Then
@@ -440,7 +446,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 表示中の月の、その科目の伝票を日付順に返す。
+    ''' Returns the category's entries of the month shown, in date order.
     ''' </summary>
     Public Function dt_getKamokuList(ByVal id As Integer, ByRef lst() As ST_DENPYO) As Integer
         Dim n As Integer = 0
@@ -463,7 +469,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' lst のうち std と同じ年月の、その科目の合計。
+    ''' Total of the category over the entries in lst that fall in the year and month of std.
     ''' </summary>
     Public Function dt_getKamokuKei(ByVal lst As ArrayList, ByVal std As ST_DATE, ByVal id As Integer) As Integer
         Dim kei As Integer = 0
@@ -495,7 +501,7 @@ Module data
     End Function
 
     ''' <summary>
-    ''' 空の摘要と、その科目に既にある摘要は足さない。
+    ''' An empty memo, or one the category already has, is not added.
     ''' </summary>
     Public Sub dt_addTekiyoSub(ByVal id As Integer, ByVal memo As String)
         If memo.Length = 0 Then Exit Sub

@@ -1,11 +1,11 @@
--- 家計簿の表。どのデータベースにも読み込める: mariadb evdavo < evdavo.sql
+-- The account book's tables. They load into any database: mariadb evdavo < evdavo.sql
 CREATE TABLE IF NOT EXISTS person (
   id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
   name VARCHAR(100) NOT NULL,
   deleteflag INT NOT NULL DEFAULT 0
 ) DEFAULT CHARSET = utf8mb4;
 
--- type 0 は入金、1 は出金
+-- type 0 is income, 1 is expense
 CREATE TABLE IF NOT EXISTS kamoku (
   id INT NOT NULL PRIMARY KEY,
   name VARCHAR(100) NOT NULL,
@@ -24,7 +24,7 @@ CREATE TABLE IF NOT EXISTS denpyo (
   KEY (person, ymd)
 ) DEFAULT CHARSET = utf8mb4;
 
--- 人と月ごとの収支記録。ymd はその月の 1 日
+-- Closing record per person and month. ymd is the first day of the month
 CREATE TABLE IF NOT EXISTS shime (
   person INT NOT NULL,
   ymd DATE NOT NULL,
@@ -34,7 +34,7 @@ CREATE TABLE IF NOT EXISTS shime (
   PRIMARY KEY (person, ymd)
 ) DEFAULT CHARSET = utf8mb4;
 
--- 科目ごとの摘要の選択肢
+-- Memo choices per category
 CREATE TABLE IF NOT EXISTS tekiyosub (
   kamoku INT NOT NULL,
   memo VARCHAR(255) NOT NULL,

@@ -15,7 +15,7 @@ Public Class frmDB
         Return 0
     End Function
 
-    ' 保存した設定は、次の接続から使われる
+    ' The saved settings are used from the next connection on.
     Private Sub btnToroku_Click(sender As Object, e As EventArgs) Handles btnToroku.Click
         dbServer = txtServer.Text
         dbPort = txtPort.Text
