@@ -1025,6 +1025,7 @@ Public Class Form1
 
     Private Sub reset4()
         n4bak = 0
+        n4Btn = -1
         lbl4.Text = ""
     End Sub
 

@@ -81,20 +81,20 @@ Module common
         EWX_FORCEIFHUNG = &H10
     End Enum
 
-    Declare Function MessageBeep Lib "user32" (ByVal wType As Long) As Long
+    Declare Function MessageBeep Lib "user32" (ByVal wType As Integer) As Integer
     Declare Function GetPrivateProfileString Lib "kernel32" _
         Alias "GetPrivateProfileStringA" _
         (ByVal lpApplicationName As String, _
         ByVal lpKeyName As String, _
         ByVal lpDefault As String, _
         ByVal lpReturnedString As String, _
-        ByVal nSize As Long, _
-        ByVal lpFileName As String) As Long
+        ByVal nSize As Integer, _
+        ByVal lpFileName As String) As Integer
     Declare Function sndPlaySound Lib "winmm.dll" _
         Alias "sndPlaySoundA" ( _
             ByVal lpszSoundName As String, _
-            ByVal uFlags As Long _
-    ) As Long
+            ByVal uFlags As Integer _
+    ) As Integer
     Public Const C_SOUND_PONNE = 0
     Public Const SND_ASYNC = &H1
     Public Const SND_LOOP = &H8
@@ -107,15 +107,15 @@ Module common
      ByVal lpKeyName As String, _
      ByVal lpString As String, _
      ByVal lpFileName As String) _
-     As Long
+     As Integer
 
     Declare Function ExitWindowsEx Lib "user32" ( _
-        ByVal uFlags As Long, _
-        ByVal dwReserved As Long _
-    ) As Long
+        ByVal uFlags As Integer, _
+        ByVal dwReserved As Integer _
+    ) As Integer
 
     Declare Sub Sleep Lib "kernel32" ( _
-        ByVal dwMilliseconds As Long _
+        ByVal dwMilliseconds As Integer _
     )
     ''' <summary>
     ''' Codes for the Zeikubun argument of Cmn_GetZeikomi. C_TAX_ZUMI takes the same path as
@@ -353,8 +353,8 @@ Module common
     End Function
 
     ''' <summary>
-    ''' Accepts an optional leading '-', digits and at most one '.'. "", "-" and "." all return
-    ''' True, and exponents and thousands separators are rejected.
+    ''' Accepts an optional leading '-', digits and at most one '.', with at least one digit. "",
+    ''' "-" and "." return False, and exponents and thousands separators are rejected.
     ''' </summary>
     Public Function Com_IsSingle(ByVal str As String) As Boolean
         Dim i As Integer
@@ -380,7 +380,7 @@ Module common
             End If
 ss:
         Next i
-        Com_IsSingle = True
+        Com_IsSingle = (Len(str) - ptnum - IIf(Left(str, 1) = "-", 1, 0) > 0)
     End Function
 
     ''' <summary>
@@ -464,13 +464,14 @@ ss:
 ' サブルーチン名：Cmn_GetDate	
 ' 機能：システム日時を取得し，日付構造体に設定する関数
     Public Function Cmn_GetDate(ByRef st As ST_DATE) As Boolean
-        st.year = Year(Now)
-        st.month = Month(Now)
-        st.day = Microsoft.VisualBasic.Day(Now)
-        st.hour = Hour(Now)
-        st.minute = Minute(Now)
-        st.second = Second(Now)
-        ' Returns False only for dates on or before 1868-09-08.
+        Dim tm As Date = Now
+        st.year = Year(tm)
+        st.month = Month(tm)
+        st.day = Microsoft.VisualBasic.Day(tm)
+        st.hour = Hour(tm)
+        st.minute = Minute(tm)
+        st.second = Second(tm)
+        ' Returns False only for dates before 1868-09-08.
         Cmn_GetDate = Cmn_GetWarekiData(st)
     End Function
 
@@ -1036,7 +1037,7 @@ ss:
             Else
                 wareki_base(wareki_entry).year = CInt(Val(Left(ymd, 2)) + 2000)
             End If
-            wareki_base(wareki_entry).month = CInt(Val(Mid(ymd, 4, 2)))
+            wareki_base(wareki_entry).month = CInt(Val(Mid(ymd, 3, 2)))
             wareki_base(wareki_entry).day = CInt(Val(Right(ymd, 2)))
         End If
 
@@ -1048,27 +1049,27 @@ ss:
     End Function
 
     ''' <summary>
-    ''' Fills week (1 = Sunday to 7 = Saturday) and, from the four-entry table, gengo, gen and nen.
-    ''' Only indexes 0–3 of these arrays are read. For dates on or before 1868-09-08 it returns
+    ''' Fills week (1 = Sunday to 7 = Saturday) and, from the five-entry table, gengo, gen and nen.
+    ''' Only indexes 0–4 of these arrays are read. For dates before 1868-09-08 it returns
     ''' False and leaves gengo, gen and nen as they were. CDate raises InvalidCastException when
     ''' year, month and day do not form a date.
     ''' </summary>
     Public Function Cmn_GetWarekiData(ByRef st As ST_DATE) As Boolean
-        Dim gyear() As Integer = {1868, 1912, 1926, 1989, 30, 31, 30, 31, 31, 30, 31, 30, 31}
-        Dim gmonth() As Integer = {9, 7, 12, 1, 30, 31, 30, 31, 31, 30, 31, 30, 31}
-        Dim gday() As Integer = {8, 30, 25, 8, 30, 31, 30, 31, 31, 30, 31, 30, 31}
-        Dim ggengo() As String = {"明治", "大正", "昭和", "平成", 30, 31, 30, 31, 31, 30, 31, 30, 31}
-        Dim ggen() As String = {"M", "T", "S", "H", 30, 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim gyear() As Integer = {1868, 1912, 1926, 1989, 2019, 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim gmonth() As Integer = {9, 7, 12, 1, 5, 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim gday() As Integer = {8, 30, 25, 8, 1, 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim ggengo() As String = {"明治", "大正", "昭和", "平成", "令和", 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim ggen() As String = {"M", "T", "S", "H", "R", 31, 30, 31, 31, 30, 31, 30, 31}
         Dim i As Integer
         Cmn_GetWarekiData = True
         st.week = Weekday(CDate(Str(st.year) + "/" + Str(st.month) + "/" + Str(st.day)) _
                        , FirstDayOfWeek.Sunday)
-        ' Scans from the latest entry back. A date belongs to entry i only when it is strictly
-        ' later than that entry's date. nen = year - (start year - 1), so 1990-04-01 falls in
-        ' entry 3 with nen 1990 - 1988 = 2.
-        For i = 3 To 0 Step -1
+        ' Scans from the latest entry back. A date belongs to entry i from that entry's first
+        ' day on. nen = year - (start year - 1), so 1990-04-01 falls in entry 3 with nen 1990 -
+        ' 1988 = 2.
+        For i = 4 To 0 Step -1
             If ymdcmp(st.year, st.month, st.day _
-                      , gyear(i), gmonth(i), gday(i)) > 0 Then
+                      , gyear(i), gmonth(i), gday(i)) >= 0 Then
 
                 st.gengo = ggengo(i)
                 st.gen = ggen(i)
@@ -1086,14 +1087,14 @@ ss:
     ''' before its entry's start day comes back with the earlier entry's letter.
     ''' </summary>
     Public Function Cmn_GetSeirekiData(ByRef st As ST_DATE) As Boolean
-        Dim gyear() As Integer = {1868, 1912, 1926, 1989, 30, 31, 30, 31, 31, 30, 31, 30, 31}
-        Dim ggen() As String = {"M", "T", "S", "H", 30, 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim gyear() As Integer = {1868, 1912, 1926, 1989, 2019, 31, 30, 31, 31, 30, 31, 30, 31}
+        Dim ggen() As String = {"M", "T", "S", "H", "R", 31, 30, 31, 31, 30, 31, 30, 31}
         Dim i As Integer
         Dim sttemp As ST_DATE
 
         sttemp = st
         Cmn_GetSeirekiData = False
-        For i = 3 To 0 Step -1
+        For i = 4 To 0 Step -1
             If ggen(i) = sttemp.gen Then
 
                 Cmn_GetSeirekiData = True
@@ -1196,7 +1197,8 @@ ss:
         Do While (True)
             r = (std.hour * 60) + std.minute
             If (r < min) Then
-                min = min - r
+                ' Stepping from 00:00 back to 23:59 takes one more minute.
+                min = min - r - 1
                 Cmn_GetBackDay(std, 1)
                 std.hour = 23
                 std.minute = 59
@@ -1551,6 +1553,7 @@ err:
         buf3 = Replace(buf3, "大正", "T")
         buf3 = Replace(buf3, "昭和", "S")
         buf3 = Replace(buf3, "平成", "H")
+        buf3 = Replace(buf3, "令和", "R")
         buf3 = Replace(buf3, "年", ".")
         buf3 = Replace(buf3, "月", ".")
         buf3 = Replace(buf3, "日", ".")
@@ -1560,10 +1563,10 @@ err:
         buf3 = ""
         buf2 = Left(buf, 1)
         ' Keeps only digits, turning each run of other characters after a digit into one '.'. A
-        ' leading H, S, T or M is skipped here and kept in buf2, so "H2.4.1." becomes "2.4.1.".
+        ' leading R, H, S, T or M is skipped here and kept in buf2, so "H2.4.1." becomes "2.4.1.".
         For i = 1 To Len(buf)
             ch = Mid(buf, i, 1)
-            If (i = 1 And (ch = "H" Or ch = "S" Or ch = "T" Or ch = "M")) Then
+            If (i = 1 And (ch = "R" Or ch = "H" Or ch = "S" Or ch = "T" Or ch = "M")) Then
                 Continue For
             End If
             If (ch >= "0" And ch <= "9") Then
@@ -1577,7 +1580,7 @@ err:
         ' st is cleared only at this point, so the earlier False for empty text leaves st as it
         ' was.
         Call Cmn_ClearDateStructure(st)
-        If (buf2 = "H" Or buf2 = "S" Or buf2 = "T" Or buf2 = "M") Then
+        If (buf2 = "R" Or buf2 = "H" Or buf2 = "S" Or buf2 = "T" Or buf2 = "M") Then
             If (Len(buf3) < 2) Then Return False
             buf = buf3
             Cmn_GetStringCSV(buf, buf3, 1, ".")
@@ -1600,7 +1603,7 @@ err:
             buf = buf3
             Cmn_GetStringCSV(buf, buf3, 1, ".")
             ' Eight digits are read as yyyyMMdd; otherwise year, month and day are the first three
-            ' fields. A leading letter other than H, S, T or M was dropped as a non-digit, and the
+            ' fields. A leading letter other than R, H, S, T or M was dropped as a non-digit, and the
             ' rest is read this way.
             If (Len(buf3) = 8) Then
                 st.year = Val(Left(buf3, 4))
@@ -1711,7 +1714,7 @@ err:
     ' 戻り値：ポイント
     Public Function mmtop(ByVal val As Single)
         Dim i As Single
-        i = (val * 5.67)
+        i = (val * 56.7)
         mmtop = i / 20
     End Function
 
@@ -2220,7 +2223,7 @@ err:
                     sw += 1
 
                     If (Len(buf2) >= size) Then
-                        If (bKinsoku = True And sw < Len(str) And (Mid(str, sw, 1)) = "。") Then
+                        If (bKinsoku = True And sw <= Len(str) And (Mid(str, sw, 1)) = "。") Then
                             sw += 1
                         End If
                         bNextFlg = True
@@ -2733,8 +2736,9 @@ err:
             If (bufa = "<") Then
                 llt = 1
                 ' The listed tags keep llt = 1, and their '<' becomes the full-width '＜'. <img
-                ' sets llt = 2 and is checked below, and any other '<' is kept. Matching is by
-                ' prefix, so "<link" also catches longer names that start with it.
+                ' sets llt = 2 and is checked below, and any other '<' is kept unless it carries an
+                ' event handler. Matching is by prefix, so "<link" also catches longer names that
+                ' start with it.
                 If Mid(s, i, 7) = "<applet" Then
                 ElseIf Mid(s, i, 5) = "<body" Then
                 ElseIf Mid(s, i, 6) = "<embed" Then
@@ -2752,6 +2756,11 @@ err:
                     llt = 2
                 Else
                     llt = 0
+                End If
+                ' Any tag whose text up to the next '>' carries an event handler attribute such as
+                ' onerror= is treated as a listed one.
+                If RegularExpressions.Regex.IsMatch(Split(Mid(s, i + 1), ">")(0), "[\s/""']on[a-z]+\s*=") Then
+                    llt = 1
                 End If
                 If (llt = 1) Then
                     bufa = "＜"

@@ -158,6 +158,7 @@ Public Class frmKamoku
             End If
 
             ' The second argument is the code the row had before this edit; add mode passes 0.
+            st.deleteflag = stKamoku(idx).deleteflag
             dt_writeKamoku(st, stKamoku(idx).id)
 
         End If

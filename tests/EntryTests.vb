@@ -92,6 +92,10 @@ Public Class EntryTests
                 f.txtKingaku.Text = "999"
                 Keys(f, f.Button18)
                 Assert.Equal("1078", f.txtKingaku.Text)
+                Keys(f, f.Button2, f.btn4kakeru)
+                f.lvIn.Items(0).Selected = True
+                Keys(f, f.Button5, f.Button17)
+                Assert.Equal("5", f.txtKingaku.Text)
             End Sub)
     End Sub
 
