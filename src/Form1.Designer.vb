@@ -38,7 +38,7 @@ Partial Class Form1
         Me.txtOut = New System.Windows.Forms.TextBox()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.txtKei = New System.Windows.Forms.TextBox()
-        Me.lvTargetTekiyo = New System.Windows.Forms.Label()
+        Me.lblTargetTekiyo = New System.Windows.Forms.Label()
         Me.Button13 = New System.Windows.Forms.Button()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.ファイルFToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -230,15 +230,15 @@ Partial Class Form1
         Me.txtKei.TabIndex = 6
         Me.txtKei.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
-        'lvTargetTekiyo
+        'lblTargetTekiyo
         '
-        Me.lvTargetTekiyo.AutoSize = True
-        Me.lvTargetTekiyo.Font = New System.Drawing.Font("MS UI Gothic", 13.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lvTargetTekiyo.Location = New System.Drawing.Point(683, 335)
-        Me.lvTargetTekiyo.Name = "lvTargetTekiyo"
-        Me.lvTargetTekiyo.Size = New System.Drawing.Size(106, 24)
-        Me.lvTargetTekiyo.TabIndex = 31
-        Me.lvTargetTekiyo.Text = "対象科目"
+        Me.lblTargetTekiyo.AutoSize = True
+        Me.lblTargetTekiyo.Font = New System.Drawing.Font("MS UI Gothic", 13.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblTargetTekiyo.Location = New System.Drawing.Point(683, 335)
+        Me.lblTargetTekiyo.Name = "lblTargetTekiyo"
+        Me.lblTargetTekiyo.Size = New System.Drawing.Size(106, 24)
+        Me.lblTargetTekiyo.TabIndex = 31
+        Me.lblTargetTekiyo.Text = "対象科目"
         '
         'Button13
         '
@@ -600,7 +600,7 @@ Partial Class Form1
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.txtZenkuri)
         Me.Controls.Add(Me.Button13)
-        Me.Controls.Add(Me.lvTargetTekiyo)
+        Me.Controls.Add(Me.lblTargetTekiyo)
         Me.Controls.Add(Me.txtKei)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)
@@ -644,7 +644,7 @@ Partial Class Form1
     Friend WithEvents txtOut As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents txtKei As System.Windows.Forms.TextBox
-    Friend WithEvents lvTargetTekiyo As System.Windows.Forms.Label
+    Friend WithEvents lblTargetTekiyo As System.Windows.Forms.Label
     Friend WithEvents Button13 As System.Windows.Forms.Button
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents ファイルFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

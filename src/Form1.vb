@@ -364,7 +364,7 @@ Public Class Form1
         setKingaku(1)
     End Sub
 
-    Private Sub Button2_Click_1(sender As System.Object, e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         setKingaku(2)
     End Sub
 
@@ -400,7 +400,7 @@ Public Class Form1
         setKingaku(10)
     End Sub
 
-    Private Sub Button6_Click_1(sender As System.Object, e As System.EventArgs) Handles Button6.Click
+    Private Sub Button6_Click(sender As System.Object, e As System.EventArgs) Handles Button6.Click
         setKingaku(100)
     End Sub
 
@@ -469,7 +469,7 @@ Public Class Form1
         nLastSelectTekiyoID = stKamokuOut(item.Index).id
 
         ResetListViewDenpyo(-1)
-        lvTargetTekiyo.Text = stKamokuOut(item.Index).name
+        lblTargetTekiyo.Text = stKamokuOut(item.Index).name
 
         resetInput()
     End Sub
@@ -494,7 +494,7 @@ Public Class Form1
         nLastSelectTekiyoID = stKamokuIn(item.Index).id
 
         ResetListViewDenpyo(-1)
-        lvTargetTekiyo.Text = stKamokuIn(item.Index).name
+        lblTargetTekiyo.Text = stKamokuIn(item.Index).name
 
         resetInput()
     End Sub
@@ -1033,7 +1033,7 @@ Public Class Form1
         n4Btn = btn
     End Sub
 
-    Private Sub Button17_Click(sender As System.Object, e As System.EventArgs) Handles btn4waru.Click
+    Private Sub btn4waru_Click(sender As System.Object, e As System.EventArgs) Handles btn4waru.Click
         set4(1)
     End Sub
 
@@ -1049,7 +1049,7 @@ Public Class Form1
         set4(4)
     End Sub
 
-    Private Sub Button17_Click_1(sender As System.Object, e As System.EventArgs) Handles Button17.Click
+    Private Sub Button17_Click(sender As System.Object, e As System.EventArgs) Handles Button17.Click
         set4(0)
     End Sub
 

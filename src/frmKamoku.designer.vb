@@ -27,7 +27,7 @@ Partial Class frmKamoku
         Me.btnToroku = New System.Windows.Forms.Button()
         Me.txtKamoku = New System.Windows.Forms.TextBox()
         Me.btnDel = New System.Windows.Forms.Button()
-        Me.lvTargetTekiyo = New System.Windows.Forms.Label()
+        Me.lblKamokuCD = New System.Windows.Forms.Label()
         Me.Button3 = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
@@ -73,15 +73,15 @@ Partial Class frmKamoku
         Me.btnDel.Text = "削除"
         Me.btnDel.UseVisualStyleBackColor = True
         '
-        'lvTargetTekiyo
+        'lblKamokuCD
         '
-        Me.lvTargetTekiyo.AutoSize = True
-        Me.lvTargetTekiyo.Font = New System.Drawing.Font("MS UI Gothic", 13.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lvTargetTekiyo.Location = New System.Drawing.Point(467, 28)
-        Me.lvTargetTekiyo.Name = "lvTargetTekiyo"
-        Me.lvTargetTekiyo.Size = New System.Drawing.Size(90, 24)
-        Me.lvTargetTekiyo.TabIndex = 37
-        Me.lvTargetTekiyo.Text = "科目CD"
+        Me.lblKamokuCD.AutoSize = True
+        Me.lblKamokuCD.Font = New System.Drawing.Font("MS UI Gothic", 13.8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblKamokuCD.Location = New System.Drawing.Point(467, 28)
+        Me.lblKamokuCD.Name = "lblKamokuCD"
+        Me.lblKamokuCD.Size = New System.Drawing.Size(90, 24)
+        Me.lblKamokuCD.TabIndex = 37
+        Me.lblKamokuCD.Text = "科目CD"
         '
         'Button3
         '
@@ -144,7 +144,7 @@ Partial Class frmKamoku
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Button3)
-        Me.Controls.Add(Me.lvTargetTekiyo)
+        Me.Controls.Add(Me.lblKamokuCD)
         Me.Controls.Add(Me.btnDel)
         Me.Controls.Add(Me.txtKamoku)
         Me.Controls.Add(Me.btnToroku)
@@ -164,7 +164,7 @@ Partial Class frmKamoku
     Friend WithEvents btnToroku As System.Windows.Forms.Button
     Friend WithEvents txtKamoku As System.Windows.Forms.TextBox
     Friend WithEvents btnDel As System.Windows.Forms.Button
-    Friend WithEvents lvTargetTekiyo As System.Windows.Forms.Label
+    Friend WithEvents lblKamokuCD As System.Windows.Forms.Label
     Friend WithEvents Button3 As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox

@@ -9,7 +9,7 @@ Public Class frmPerson
         ' Selecting row 0 raises SelectedIndexChanged, which resets idxNow to 0.
         Me.ListBox1.SelectedIndex = 0
     End Sub
-    Private Sub frmKamoku_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPerson_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         resetListbox()
     End Sub
     Public Function CreateDlg(ByVal frm As System.Windows.Forms.Form) As Integer
@@ -70,7 +70,7 @@ Public Class frmPerson
         resetListbox()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
+    Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
         Dim idx As Integer = idxNow - 1
         Dim ii As Integer
         Dim enabledCount As Integer = 0

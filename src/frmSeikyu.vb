@@ -3,7 +3,7 @@ Public Class frmSeikyu
     Private idxNow As Integer = 0
 
     'ロードイベント
-    Private Sub frmKamoku_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmSeikyu_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         lblName.Text = Cmn_GetDateString("Gn年m月分 ", stdTarget) & stPerson(idxPerson).name
 
