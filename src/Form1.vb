@@ -220,8 +220,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        Dim item As New ListViewItem
-        item = lvDen.SelectedItems(0)
+        Dim item As ListViewItem = lvDen.SelectedItems(0)
 
         ' Guards against the list and the array falling out of step before an array index is used.
         If item.Index >= stDenpyoNows Then
@@ -464,8 +463,7 @@ Public Class Form1
 
     Private Sub selectOut()
         If lvOut.SelectedItems.Count = 0 Then Exit Sub
-        Dim item As New ListViewItem
-        item = lvOut.SelectedItems(0)
+        Dim item As ListViewItem = lvOut.SelectedItems(0)
         nLastSelectTekiyoID = stKamokuOut(item.Index).id
 
         ResetListViewDenpyo(-1)
@@ -489,8 +487,7 @@ Public Class Form1
 
     Private Sub selectIn()
         If lvIn.SelectedItems.Count = 0 Then Exit Sub
-        Dim item As New ListViewItem
-        item = lvIn.SelectedItems(0)
+        Dim item As ListViewItem = lvIn.SelectedItems(0)
         nLastSelectTekiyoID = stKamokuIn(item.Index).id
 
         ResetListViewDenpyo(-1)
@@ -653,16 +650,16 @@ Public Class Form1
         Dim udtDenpyos As New ArrayList()
         Dim KamokuColl As ArrayList
         Dim k As ST_DENPYO
-        Dim p As Object
-        Dim t As Object
+        Dim oExcel As Object
+        Dim OSheet As Object
         Dim myYear As Integer
         Dim myRow As Integer
-        Dim strName As Object
-        Dim d As Object
-        Dim US0() As String
+        Dim strName As String
+        Dim oBook As Object
+        Dim monthCols() As String
         Dim monthno As Integer
         Dim yen As Integer
-        Dim td As Object
+        Dim oActiveBook As Object
         Dim std As ST_DATE
         Dim s As ST_SHIME
 
@@ -688,14 +685,14 @@ Public Class Form1
             If stKamoku(i).type <> 1 Then
                 If stKamoku(i).deleteflag = 1 Then
                     ' 科目マスタは削除だが、データがある場合は残す
-                    Dim d2 As Boolean = False
+                    Dim flg As Boolean = False
                     For Each k In udtDenpyos
                         If (stKamoku(i).id = k.kamoku) Then
-                            d2 = True
+                            flg = True
                             Exit For
                         End If
                     Next
-                    If Not d2 Then Continue For
+                    If Not flg Then Continue For
                 End If
                 kk = New ST_KAMOKU
                 kk.copy(stKamoku(i))
@@ -706,14 +703,14 @@ Public Class Form1
             If stKamoku(i).type <> 0 Then
                 If stKamoku(i).deleteflag = 1 Then
                     ' 科目マスタは削除だが、データがある場合は残す
-                    Dim d2 As Boolean = False
+                    Dim flg As Boolean = False
                     For Each k In udtDenpyos
                         If (stKamoku(i).id = k.kamoku) Then
-                            d2 = True
+                            flg = True
                             Exit For
                         End If
                     Next
-                    If Not d2 Then Continue For
+                    If Not flg Then Continue For
                 End If
                 kk = New ST_KAMOKU
                 kk.copy(stKamoku(i))
@@ -735,39 +732,39 @@ Public Class Form1
         End Try
 
 
-        p = VB.CreateObject("Excel.Application")
-        p.visible = False
+        oExcel = VB.CreateObject("Excel.Application")
+        oExcel.visible = False
         ' With alerts off, SaveAs overwrites without prompting and Excel stays hidden.
-        p.displayalerts = False
-        d = p.Workbooks.Open(strName)
-        td = p.activeworkbook
-        t = td.Sheets("Sheet1")
-        t.Range("A1").Value = stdTarget.year.ToString & "年度月別収支一覧表"
+        oExcel.displayalerts = False
+        oBook = oExcel.Workbooks.Open(strName)
+        oActiveBook = oExcel.activeworkbook
+        OSheet = oActiveBook.Sheets("Sheet1")
+        OSheet.Range("A1").Value = stdTarget.year.ToString & "年度月別収支一覧表"
         myRow = 3
 
         For Each kk In KamokuColl
-            t.Range("A" & myRow.ToString).Value = kk.id.ToString
-            t.Range("B" & myRow.ToString).Value = kk.name
+            OSheet.Range("A" & myRow.ToString).Value = kk.id.ToString
+            OSheet.Range("B" & myRow.ToString).Value = kk.name
             If kk.type = 0 Then
-                t.Range("C" & myRow.ToString).Value = "入金"
+                OSheet.Range("C" & myRow.ToString).Value = "入金"
             Else
-                t.Range("C" & myRow.ToString).Value = "出金"
+                OSheet.Range("C" & myRow.ToString).Value = "出金"
             End If
             myRow += 1
         Next
 
         myRow += 1
-        t.Range("B" & myRow.ToString).Value = "前月繰越"
+        OSheet.Range("B" & myRow.ToString).Value = "前月繰越"
         myRow += 1
-        t.Range("B" & myRow.ToString).Value = "入金計"
+        OSheet.Range("B" & myRow.ToString).Value = "入金計"
         myRow += 1
-        t.Range("B" & myRow.ToString).Value = "出金計"
+        OSheet.Range("B" & myRow.ToString).Value = "出金計"
         myRow += 1
-        t.Range("B" & myRow.ToString).Value = "収支"
+        OSheet.Range("B" & myRow.ToString).Value = "収支"
         myRow += 1
 
         ' Column D is January. Only the first 12 letters are used.
-        US0 = New String(31) {"D", "E", "F", "G", "H", "I", "J", "K", "L", "M", "N", "O", _
+        monthCols = New String(31) {"D", "E", "F", "G", "H", "I", "J", "K", "L", "M", "N", "O", _
             "P", "Q", "R", "S", "T", "U", "V", "W", "X", "Y", "Z", "AA", "AB", "AC", "AD", "AE", "AF", "AG", "AH", "AI"}
         std = stdTarget
         std.month = 1
@@ -778,33 +775,33 @@ Public Class Form1
             myRow = 3
             For Each kk In KamokuColl
                 yen = dt_getKamokuKei(udtDenpyos, std, kk.id)
-                t.Range(US0(monthno) & myRow.ToString).Value = yen.ToString("#,##0")
+                OSheet.Range(monthCols(monthno) & myRow.ToString).Value = yen.ToString("#,##0")
                 myRow += 1
             Next
 
             web_readShime(std, s)
 
             myRow += 1
-            t.Range(US0(monthno) & myRow.ToString).Value = s.zenkuri.ToString("#,##0")
+            OSheet.Range(monthCols(monthno) & myRow.ToString).Value = s.zenkuri.ToString("#,##0")
             myRow += 1
-            t.Range(US0(monthno) & myRow.ToString).Value = s.nyukin.ToString("#,##0")
+            OSheet.Range(monthCols(monthno) & myRow.ToString).Value = s.nyukin.ToString("#,##0")
             myRow += 1
-            t.Range(US0(monthno) & myRow.ToString).Value = s.syukkin.ToString("#,##0")
+            OSheet.Range(monthCols(monthno) & myRow.ToString).Value = s.syukkin.ToString("#,##0")
             myRow += 1
-            t.Range(US0(monthno) & myRow.ToString).Value = (s.zenkuri + s.nyukin - s.syukkin).ToString("#,##0")
+            OSheet.Range(monthCols(monthno) & myRow.ToString).Value = (s.zenkuri + s.nyukin - s.syukkin).ToString("#,##0")
             myRow += 1
 
             std.month += 1
         Next monthno
 
 
-        d.SaveAs(strName)
-        d.Close()
-        p.Application.Quit
-        t = Nothing
-        td = Nothing
-        d = Nothing
-        p = Nothing
+        oBook.SaveAs(strName)
+        oBook.Close()
+        oExcel.Application.Quit
+        OSheet = Nothing
+        oActiveBook = Nothing
+        oBook = Nothing
+        oExcel = Nothing
 
         Process.Start(strName)
     End Sub
@@ -812,15 +809,15 @@ Public Class Form1
     Private Sub list2_ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles list2_ToolStripMenuItem.Click
         Dim i As Integer
         Dim j As Integer
-        Dim f As Boolean
+        Dim flg As Boolean
         Dim myRow As Integer
 
-        Dim p As Object
-        Dim t As Object
-        Dim td As Object
-        Dim US As String
-        Dim strName As Object
-        Dim d As Object
+        Dim oExcel As Object
+        Dim OSheet As Object
+        Dim oActiveBook As Object
+        Dim strDay As String
+        Dim strName As String
+        Dim oBook As Object
 
         dt_activate()
 
@@ -832,16 +829,16 @@ Public Class Form1
             If stKamoku(i).type <> 1 Then
                 If stKamoku(i).deleteflag = 1 Then
                     ' 科目マスタは削除だが、データがある場合は残す
-                    f = False
+                    flg = False
                     ' stDenpyo is the displayed month's entry set loaded by resetData, so this
                     ' report always covers stdTarget's month.
                     For j = 0 To stDenpyos - 1
                         If (stKamoku(i).id = stDenpyo(j).kamoku) Then
-                            f = True
+                            flg = True
                             Exit For
                         End If
                     Next
-                    If Not f Then Continue For
+                    If Not flg Then Continue For
                 End If
                 kk = New ST_KAMOKU
                 kk.copy(stKamoku(i))
@@ -852,14 +849,14 @@ Public Class Form1
             If stKamoku(i).type <> 0 Then
                 If stKamoku(i).deleteflag = 1 Then
                     ' 科目マスタは削除だが、データがある場合は残す
-                    f = False
+                    flg = False
                     For j = 0 To stDenpyos - 1
                         If (stKamoku(i).id = stDenpyo(j).kamoku) Then
-                            f = True
+                            flg = True
                             Exit For
                         End If
                     Next
-                    If Not f Then Continue For
+                    If Not flg Then Continue For
                 End If
                 kk = New ST_KAMOKU
                 kk.copy(stKamoku(i))
@@ -877,33 +874,33 @@ Public Class Form1
             Exit Sub
         End Try
 
-        p = VB.CreateObject("Excel.Application")
+        oExcel = VB.CreateObject("Excel.Application")
 
-        p.visible = False
-        p.displayalerts = False
-        d = p.Workbooks.Open(strName)
-        td = p.activeworkbook
+        oExcel.visible = False
+        oExcel.displayalerts = False
+        oBook = oExcel.Workbooks.Open(strName)
+        oActiveBook = oExcel.activeworkbook
 
-        t = td.Sheets("Sheet1")
-        t.Range("A1").Value = stdTarget.year.ToString & "年" + stdTarget.month.ToString & "月明細表"
+        OSheet = oActiveBook.Sheets("Sheet1")
+        OSheet.Range("A1").Value = stdTarget.year.ToString & "年" + stdTarget.month.ToString & "月明細表"
         myRow = 3
         For Each k As ST_KAMOKU In KamokuColl
-            t.Range("A" & myRow.ToString).Value = k.id.ToString
-            t.Range("B" & myRow.ToString).Value = k.name
+            OSheet.Range("A" & myRow.ToString).Value = k.id.ToString
+            OSheet.Range("B" & myRow.ToString).Value = k.name
             If k.type = 0 Then
-                t.Range("C" & myRow.ToString).Value = "入金"
+                OSheet.Range("C" & myRow.ToString).Value = "入金"
             Else
-                t.Range("C" & myRow.ToString).Value = "出金"
+                OSheet.Range("C" & myRow.ToString).Value = "出金"
             End If
 
             Dim bb As Boolean = False
             Dim total As Integer = 0
             For i = 0 To stDenpyos - 1
                 If stDenpyo(i).kamoku = k.id Then
-                    US = Cmn_GetDateString("d(W)", stDenpyo(i).ymd)
-                    t.Range("D" & myRow.ToString).Value = US
-                    t.Range("E" & myRow.ToString).Value = stDenpyo(i).memo
-                    t.Range("F" & myRow.ToString).Value = stDenpyo(i).yen.ToString
+                    strDay = Cmn_GetDateString("d(W)", stDenpyo(i).ymd)
+                    OSheet.Range("D" & myRow.ToString).Value = strDay
+                    OSheet.Range("E" & myRow.ToString).Value = stDenpyo(i).memo
+                    OSheet.Range("F" & myRow.ToString).Value = stDenpyo(i).yen.ToString
 
                     total += stDenpyo(i).yen
                     myRow += 1
@@ -915,20 +912,20 @@ Public Class Form1
             ' entries fill rows 3 to 5, the total goes in G5, and the next category starts at row
             ' 7.
             If bb Then
-                t.Range("G" & (myRow - 1).ToString).Value = total.ToString
+                OSheet.Range("G" & (myRow - 1).ToString).Value = total.ToString
             Else
                 myRow += 1
             End If
             myRow += 1
         Next
 
-        d.SaveAs(strName)
-        d.Close()
-        p.Application.Quit()
-        t = Nothing
-        td = Nothing
-        d = Nothing
-        p = Nothing
+        oBook.SaveAs(strName)
+        oBook.Close()
+        oExcel.Application.Quit()
+        OSheet = Nothing
+        oActiveBook = Nothing
+        oBook = Nothing
+        oExcel = Nothing
 
         Process.Start(strName)
     End Sub
@@ -1054,15 +1051,16 @@ Public Class Form1
     End Sub
 
     Private Sub Button18_Click(sender As System.Object, e As System.EventArgs) Handles Button18.Click
-        Dim z As Integer
-        Dim c As Integer
+        Dim zeinuki As Integer
+        Dim zeigaku As Integer
 
         set4(0)
         Dim a As Integer = cmn_CInt(txtKingaku.Text)
         If a <= 0 Then Exit Sub
 
-        ' The returned value replaces the amount. The values written to c and z are not used.
-        a = Cmn_GetZeikomi(0, 8, a, c, z)
+        ' The returned value replaces the amount. The values written to zeigaku and zeinuki are
+        ' not used.
+        a = Cmn_GetZeikomi(C_TAX_OUT, 8, a, zeigaku, zeinuki)
 
         txtKingaku.Text = a.ToString
     End Sub
