@@ -39,29 +39,29 @@ Public Class frmSeikyu
         Call dt_activate()
         Call Cmn_DATEtoSTDATE(stim, DateTimePicker1.Value)
 
-        '全電票リーダー
-        Dim arlistd As New ArrayList
-        '科目計用一時フィールド
-        Dim arlistk As ArrayList
-        '前繰りも含めた科目集計一時フィールド
-        Dim arlistn As ArrayList
-        '内訳一時フィールド
-        Dim arlistuu As ArrayList
-        '請求額一時フィールド
-        Dim arlistuuu As ArrayList
+        '全伝票
+        Dim arlistDenpyo As New ArrayList
+        '対象科目
+        Dim arlistKamoku As ArrayList
+        '明細の金額
+        Dim arlistKingaku As ArrayList
+        '科目計
+        Dim arlistSyokei As ArrayList
+        '明細の内容
+        Dim arlistNaiyou As ArrayList
         Dim i As Integer
         Dim moto As Integer
         Dim motoSub As Integer
         Dim Rng As Object
         Dim temp As Integer
         Dim temp2 As String
-        Dim saki As String
-        Dim Sheets As Integer
-        Dim strage As Object
+        Dim strTemplate As String
+        Dim sheetNo As Integer
+        Dim strName As String
 
-        Dim sheetObj As Object
+        Dim oBook As Object
 
-        '全電票を読み込む
+        '全伝票を読み込む
         Dim stFrom As ST_DATE = stdTarget
         ' Entries are read from January 1 of the target year to the month's last day (month 6
         ' reads 1/1 to 6/30). The deleted-category check therefore sees the year so far.
@@ -69,11 +69,11 @@ Public Class frmSeikyu
         stFrom.day = 1
         Dim stTo As ST_DATE = stdTarget
         stTo.day = Cmn_GetMonthDays(stdTarget)
-        Call web_readDenpyoEx(stFrom, stTo, arlistd)
+        Call web_readDenpyoEx(stFrom, stTo, arlistDenpyo)
 
         '科目別集計
-        arlistk = New ArrayList
-        arlistk.Clear()
+        arlistKamoku = New ArrayList
+        arlistKamoku.Clear()
         Dim stm As ST_KAMOKU '作業用科目
         ' Categories with type 1 come before those with type 0. A deleted category is kept only if
         ' some read entry still uses it.
@@ -81,8 +81,8 @@ Public Class frmSeikyu
             If stKamoku(i).type <> 0 Then
                 If stKamoku(i).deleteflag = 1 Then  '項目削除済み
                     Dim flg As Boolean = False
-                    '該当リーダーはあるかを調べる
-                    For Each std As ST_DENPYO In arlistd
+                    '該当伝票はあるかを調べる
+                    For Each std As ST_DENPYO In arlistDenpyo
                         If stKamoku(i).id = std.kamoku Then
                             flg = True
                             Exit For
@@ -92,7 +92,7 @@ Public Class frmSeikyu
                 End If
                 stm = New ST_KAMOKU
                 stm.copy(stKamoku(i))
-                arlistk.Add(stm)
+                arlistKamoku.Add(stm)
             End If
 loop_end:
         Next
@@ -101,8 +101,8 @@ loop_end:
             If stKamoku(i).type <> 1 Then
                 If stKamoku(i).deleteflag = 1 Then  '項目削除済み
                     Dim flg As Boolean = False
-                    '該当リーダーはあるかを調べる
-                    For Each std As ST_DENPYO In arlistd
+                    '該当伝票はあるかを調べる
+                    For Each std As ST_DENPYO In arlistDenpyo
                         If stKamoku(i).id = std.kamoku Then
                             flg = True
                             Exit For
@@ -112,39 +112,39 @@ loop_end:
                 End If
                 stm = New ST_KAMOKU
                 stm.copy(stKamoku(i))
-                arlistk.Add(stm)
+                arlistKamoku.Add(stm)
             End If
 loop_end2:
         Next
 
-        saki = ""
+        strTemplate = ""
         ' A workbook named after the person overrides the default template.
         If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\" & stPerson(idxPerson).name & ".xls") = True Then
-            saki = My.Application.Info.DirectoryPath & "\" & stPerson(idxPerson).name & ".xls"
+            strTemplate = My.Application.Info.DirectoryPath & "\" & stPerson(idxPerson).name & ".xls"
         Else
-            saki = My.Application.Info.DirectoryPath & "\seikyusyo.xls"
+            strTemplate = My.Application.Info.DirectoryPath & "\seikyusyo.xls"
         End If
-        strage = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\" & stdTarget.year & "年" & stdTarget.month & "月分請求書_" & stPerson(idxPerson).name & ".xls"
+        strName = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\" & stdTarget.year & "年" & stdTarget.month & "月分請求書_" & stPerson(idxPerson).name & ".xls"
         ' The copy fails while the previous output is open in Excel, so the message asks the user
         ' to close it and nothing else runs.
         Try
-            FileCopy(saki, strage)
+            FileCopy(strTemplate, strName)
         Catch ex As Exception
-            MsgBox(strage & "を作成できません。編集中の場合は閉じてください。" & vbCrLf & "または、" & saki & "を確認してください。", MsgBoxStyle.Exclamation, myName)
+            MsgBox(strName & "を作成できません。編集中の場合は閉じてください。" & vbCrLf & "または、" & strTemplate & "を確認してください。", MsgBoxStyle.Exclamation, myName)
             Exit Sub
         End Try
 
         Dim oExcel As Object
         oExcel = CreateObject("Excel.Application")
         oExcel.visible = False
-        ' Suppressing alerts lets SaveAs overwrite strage without a prompt.
+        ' Suppressing alerts lets SaveAs overwrite strName without a prompt.
         oExcel.displayalerts = False
-        sheetObj = oExcel.Workbooks.Open(strage)
+        oBook = oExcel.Workbooks.Open(strName)
 
-        Dim oBooks As Object
-        oBooks = oExcel.activeworkbook
+        Dim oActiveBook As Object
+        oActiveBook = oExcel.activeworkbook
         Dim OSheet As Object
-        OSheet = oBooks.Sheets("Sheet1")
+        OSheet = oActiveBook.Sheets("Sheet1")
 
         '氏名の矯正
         Try
@@ -175,24 +175,24 @@ loop_end2:
         End Try
 
         moto = 0
-        arlistuu = New ArrayList
-        arlistuu.Clear()
+        arlistSyokei = New ArrayList
+        arlistSyokei.Clear()
         Try
             ' Each "kamokus" cell takes the next category whose month total is nonzero, so
-            ' zero-total categories leave no gap. arlistuu keeps the totals in the same order for
-            ' "syokeis". When categories run out, loop_end3 leaves both loops.
+            ' zero-total categories leave no gap. arlistSyokei keeps the totals in the same order
+            ' for "syokeis". When categories run out, loop_end3 leaves both loops.
             For Each Rng In OSheet.Range("kamokus")
                 Do
-                    If arlistk.Count <= moto Then
+                    If arlistKamoku.Count <= moto Then
                         GoTo loop_end3
                     End If
-                    stm = CType(arlistk(moto), ST_KAMOKU)
-                    temp = dt_getKamokuKei(arlistd, stdTarget, stm.id)
+                    stm = CType(arlistKamoku(moto), ST_KAMOKU)
+                    temp = dt_getKamokuKei(arlistDenpyo, stdTarget, stm.id)
                     If temp <> 0 Then Exit Do
                     moto += 1
                 Loop
                 Rng.Value = stm.name
-                arlistuu.Add(temp)
+                arlistSyokei.Add(temp)
                 moto += 1
             Next
         Catch ex As Exception
@@ -202,10 +202,10 @@ loop_end3:
         Try
             moto = 0
             For Each Rng In OSheet.Range("syokeis")
-                If arlistuu.Count <= moto Then
+                If arlistSyokei.Count <= moto Then
                     GoTo loop_end4
                 End If
-                temp = arlistuu(moto)
+                temp = arlistSyokei(moto)
                 Rng.Value = temp.ToString("#,##0")
                 moto += 1
             Next
@@ -260,38 +260,39 @@ loop_end4:
 
         End Try
 
-        arlistuuu = New ArrayList
-        arlistuuu.Clear()
-        arlistn = New ArrayList
-        arlistn.Clear()
+        arlistNaiyou = New ArrayList
+        arlistNaiyou.Clear()
+        arlistKingaku = New ArrayList
+        arlistKingaku.Clear()
         Dim stk As ST_KAMOKU
         Dim kei As Boolean
 
-        ' The itemised list reads stDenpyo, not arlistd. Each category with entries adds a header
-        ' row with a blank amount, so arlistuuu and arlistn always have equal counts.
-        For Each stk In arlistk
+        ' The itemised list reads stDenpyo, not arlistDenpyo. Each category with entries adds a
+        ' header row with a blank amount, so arlistNaiyou and arlistKingaku always have equal
+        ' counts.
+        For Each stk In arlistKamoku
             kei = False
             For i = 0 To stDenpyos - 1
                 If stDenpyo(i).kamoku = stk.id Then
                     If kei = False Then
-                        arlistuuu.Add(stk.name)
-                        arlistn.Add("")
+                        arlistNaiyou.Add(stk.name)
+                        arlistKingaku.Add("")
 
                         kei = True
                     End If
-                    arlistuuu.Add(Cmn_GetDateString("　m/D ", stDenpyo(i).ymd) & stDenpyo(i).memo)
-                    arlistn.Add(stDenpyo(i).yen.ToString("#,##0"))
+                    arlistNaiyou.Add(Cmn_GetDateString("　m/D ", stDenpyo(i).ymd) & stDenpyo(i).memo)
+                    arlistKingaku.Add(stDenpyo(i).yen.ToString("#,##0"))
                 End If
             Next
         Next
 
-        Sheets = 2
+        sheetNo = 2
         moto = 0
         ' The loop fills Sheet2, Sheet3 and so on until a sheet name is missing or the amount list
         ' runs out, which jumps to loop_end6.
         Do
             Try
-                OSheet = oBooks.Sheets("Sheet" & Sheets.ToString)
+                OSheet = oActiveBook.Sheets("Sheet" & sheetNo.ToString)
             Catch ex As Exception
                 Exit Do
             End Try
@@ -320,10 +321,10 @@ loop_end4:
             motoSub = moto
             Try
                 For Each Rng In OSheet.Range("mnaiyou")
-                    If arlistuuu.Count <= motoSub Then
+                    If arlistNaiyou.Count <= motoSub Then
                         GoTo loop_end5
                     End If
-                    Rng.Value = arlistuuu(motoSub)
+                    Rng.Value = arlistNaiyou(motoSub)
                     motoSub += 1
                 Next
             Catch ex As Exception
@@ -333,32 +334,32 @@ loop_end5:
             motoSub = moto
             Try
                 For Each Rng In OSheet.Range("mkingaku")
-                    If arlistn.Count <= motoSub Then
+                    If arlistKingaku.Count <= motoSub Then
                         GoTo loop_end6
                     End If
-                    Rng.Value = arlistn(motoSub)
+                    Rng.Value = arlistKingaku(motoSub)
                     motoSub += 1
                 Next
             Catch ex As Exception
 
             End Try
-            Sheets += 1
+            sheetNo += 1
             moto = motoSub
         Loop
 loop_end6:
 
-        sheetObj.SaveAs(strage)
+        oBook.SaveAs(strName)
 
-        sheetObj.Close()
+        oBook.Close()
         oExcel.Application.Quit()
 
         OSheet = Nothing
-        oBooks = Nothing
-        sheetObj = Nothing
+        oActiveBook = Nothing
+        oBook = Nothing
         oExcel = Nothing
 
         ' The saved workbook opens with the program associated with .xls.
-        System.Diagnostics.Process.Start(strage)
+        System.Diagnostics.Process.Start(strName)
 
     End Sub
 
