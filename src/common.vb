@@ -136,7 +136,7 @@ Module common
     ''' <summary>
     ''' Eleven slots, 0–10. wareki_entry counts the filled ones, at most ten.
     ''' </summary>
-    Dim wareki_base(10) As ST_WAREKI
+    Dim wareki_base(WAREKI_MAXINDEX) As ST_WAREKI
     Dim wareki_entry As Integer
 
     ''' <summary>
@@ -206,16 +206,14 @@ Module common
     Public Function Cmn_GetZeikomi(ByVal Zeikubun As Integer, ByVal zei As Integer, ByVal Kingaku As Long, ByRef zeigaku As Long, ByRef zeinuki As Long) As Long
         Dim Zk As Long = 0
         Dim workTaxRate As Double = zei
-        Dim vvVal As Double = Kingaku
-        Dim outZeigaku As Double = zeigaku
-        Dim outZeinuki As Double = zeinuki
+        Dim dKingaku As Double = Kingaku
         Select Case Zeikubun
             Case C_TAX_IN
-                zeigaku = Cmn_RoundControl(((vvVal) - (vvVal / ((workTaxRate / 100) + 1))), FractionalPart.Omission)
+                zeigaku = Cmn_RoundControl(((dKingaku) - (dKingaku / ((workTaxRate / 100) + 1))), FractionalPart.Omission)
                 Zk = Kingaku
                 zeinuki = Kingaku - zeigaku
             Case C_TAX_OUT
-                zeigaku = Cmn_RoundControl(((workTaxRate / 100) * (vvVal)), FractionalPart.Omission)
+                zeigaku = Cmn_RoundControl(((workTaxRate / 100) * (dKingaku)), FractionalPart.Omission)
                 Zk = Kingaku + zeigaku
                 zeinuki = Kingaku
             Case C_TAX_NONE
@@ -225,7 +223,7 @@ Module common
             ' Reached by C_TAX_ZUMI and by any unknown code, and computed the same way as
             ' C_TAX_IN.
             Case Else
-                zeigaku = Cmn_RoundControl(((vvVal) - (vvVal / ((workTaxRate / 100) + 1))), FractionalPart.Omission)
+                zeigaku = Cmn_RoundControl(((dKingaku) - (dKingaku / ((workTaxRate / 100) + 1))), FractionalPart.Omission)
                 Zk = Kingaku
                 zeinuki = Kingaku - zeigaku
         End Select
@@ -1022,7 +1020,7 @@ ss:
     ''' Success returns True, which is -1 as an Integer.
     ''' </summary>
     Public Function Cmn_SetWarekiBaseData(ByVal ymd As String, ByVal gengo As String, ByVal gengo2 As String) As Integer
-        If wareki_entry = 10 Then Return 0
+        If wareki_entry = WAREKI_MAXINDEX Then Return 0
         ' Ten characters are read by position as "yyyy/mm/dd", so "1989/01/08" gives 1989, 1, 8.
         If (Len(ymd) = 10) Then
             ' "2012/02/01"
@@ -1204,8 +1202,8 @@ ss:
                 std.minute = 59
             Else
                 r = r - min
-                std.hour = CInt(r \ 60)
-                std.minute = CInt(r Mod 60)
+                std.hour = r \ 60
+                std.minute = r Mod 60
                 min = 0
             End If
             If (min <= 0) Then Exit Do
@@ -1629,8 +1627,7 @@ err:
     ''' UTF-16 little-endian, two bytes per char.
     ''' </summary>
     Public Function cmn_UnicodeStringToBytes(ByVal str As String) As Byte()
-        Dim bs As Byte() = System.Text.Encoding.Unicode.GetBytes(str)
-        Return bs
+        Return System.Text.Encoding.Unicode.GetBytes(str)
     End Function
     ' サブルーチン名：cmn_sepName	
     ' 機能：文字列str内の文字列を順にbufに入れる
