@@ -583,7 +583,7 @@ Public Class Form1
 
     Private Sub Button15_Click(sender As System.Object, e As System.EventArgs) Handles Button15.Click
         Dim prev As ST_DATE
-        Dim stDenpyo As ArrayList
+        Dim arlistDenpyo As ArrayList
         Dim yennyu As Integer
         Dim yensyu As Integer
         Dim s As ST_SHIME
@@ -604,18 +604,18 @@ Public Class Form1
         Else
             ' With no record, day 1 to the last day of the previous month are summed as income −
             ' expense, with no earlier carry-over added.
-            Dim prev2 As ST_DATE
-            Dim prev3 As ST_DATE
+            Dim stFrom As ST_DATE
+            Dim stTo As ST_DATE
 
-            stDenpyo = New ArrayList
-            prev2 = prev
-            prev2.day = 1
-            prev3 = prev
-            prev3.day = Cmn_GetMonthDays(prev)
-            web_readDenpyoEx(prev2, prev3, stDenpyo)
+            arlistDenpyo = New ArrayList
+            stFrom = prev
+            stFrom.day = 1
+            stTo = prev
+            stTo.day = Cmn_GetMonthDays(prev)
+            web_readDenpyoEx(stFrom, stTo, arlistDenpyo)
 
-            yennyu = dt_getKei(stDenpyo, 0)
-            yensyu = dt_getKei(stDenpyo, 1)
+            yennyu = dt_getKei(arlistDenpyo, 0)
+            yensyu = dt_getKei(arlistDenpyo, 1)
             txtZenkuri.Text = (yennyu - yensyu).ToString("#,##0")
         End If
 
@@ -647,7 +647,7 @@ Public Class Form1
     End Sub
 
     Private Sub list1_ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles list1_ToolStripMenuItem.Click
-        Dim udtDenpyos As New ArrayList()
+        Dim arlistDenpyo As New ArrayList()
         Dim KamokuColl As ArrayList
         Dim k As ST_DENPYO
         Dim oExcel As Object
@@ -665,15 +665,15 @@ Public Class Form1
 
         dt_activate()
 
-        Dim sdt0 As ST_DATE = stdTarget
-        sdt0.month = 1
-        sdt0.day = 1
+        Dim stFrom As ST_DATE = stdTarget
+        stFrom.month = 1
+        stFrom.day = 1
 
-        Dim sdt9 As ST_DATE = stdTarget
-        sdt9.month = 12
-        sdt9.day = 31
+        Dim stTo As ST_DATE = stdTarget
+        stTo.month = 12
+        stTo.day = 31
 
-        web_readDenpyoEx(sdt0, sdt9, udtDenpyos)
+        web_readDenpyoEx(stFrom, stTo, arlistDenpyo)
 
         ' 科目選択
         KamokuColl = New ArrayList()
@@ -686,7 +686,7 @@ Public Class Form1
                 If stKamoku(i).deleteflag = 1 Then
                     ' 科目マスタは削除だが、データがある場合は残す
                     Dim flg As Boolean = False
-                    For Each k In udtDenpyos
+                    For Each k In arlistDenpyo
                         If (stKamoku(i).id = k.kamoku) Then
                             flg = True
                             Exit For
@@ -704,7 +704,7 @@ Public Class Form1
                 If stKamoku(i).deleteflag = 1 Then
                     ' 科目マスタは削除だが、データがある場合は残す
                     Dim flg As Boolean = False
-                    For Each k In udtDenpyos
+                    For Each k In arlistDenpyo
                         If (stKamoku(i).id = k.kamoku) Then
                             flg = True
                             Exit For
@@ -774,7 +774,7 @@ Public Class Form1
             ' above. The row skipped before the summary matches the blank row before 前月繰越.
             myRow = 3
             For Each kk In KamokuColl
-                yen = dt_getKamokuKei(udtDenpyos, std, kk.id)
+                yen = dt_getKamokuKei(arlistDenpyo, std, kk.id)
                 OSheet.Range(monthCols(monthno) & myRow.ToString).Value = yen.ToString("#,##0")
                 myRow += 1
             Next

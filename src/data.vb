@@ -333,21 +333,21 @@ Module data
     ''' Reads the selected person's entries for the month of std into stDenpyo, in date order.
     ''' </summary>
     Public Sub web_readDenpyo(ByVal std As ST_DATE)
-        Dim sdt0 As ST_DATE = std
-        Dim sdt9 As ST_DATE = std
-        sdt0.day = 1
-        sdt9.day = Cmn_GetMonthDays(std)
+        Dim stFrom As ST_DATE = std
+        Dim stTo As ST_DATE = std
+        stFrom.day = 1
+        stTo.day = Cmn_GetMonthDays(std)
         Dim lst As New ArrayList
-        web_readDenpyoEx(sdt0, sdt9, lst)
+        web_readDenpyoEx(stFrom, stTo, lst)
         ReDim stDenpyo(lst.Count)
         stDenpyos = lst.Count
         lst.CopyTo(stDenpyo)
     End Sub
 
-    Public Sub web_readDenpyoEx(ByVal sdt0 As ST_DATE, ByVal sdt9 As ST_DATE, ByVal lst As ArrayList)
+    Public Sub web_readDenpyoEx(ByVal stFrom As ST_DATE, ByVal stTo As ST_DATE, ByVal lst As ArrayList)
         For Each r As DataRow In dbQuery("SELECT id, kamoku, type, yen, ymd, memo FROM denpyo " &
                                          "WHERE person = @p0 AND ymd BETWEEN @p1 AND @p2 ORDER BY ymd, id",
-                                         personID(), Cmn_STDATEtoDATE(sdt0), Cmn_STDATEtoDATE(sdt9))
+                                         personID(), Cmn_STDATEtoDATE(stFrom), Cmn_STDATEtoDATE(stTo))
             lst.Add(toDenpyo(r))
         Next
     End Sub
